@@ -168,4 +168,45 @@ namespace SPIDERXLib {
             System.GC.SuppressFinalize(this);
         }
     }
+    
+    internal sealed partial class _ISpiderEvents_EventProvider {
+        
+        event _ISpiderEvents_PercentDoneEventHandler _ISpiderEvents_Event.PercentDone {
+            add {
+                this.add_PercentDone(value);
+            }
+            remove {
+                this.remove_PercentDone(value);
+            }
+        }
+        
+        event _ISpiderEvents_AbortCheckEventHandler _ISpiderEvents_Event.AbortCheck {
+            add {
+                this.add_AbortCheck(value);
+            }
+            remove {
+                this.remove_AbortCheck(value);
+            }
+        }
+        
+        /// <summary>
+        /// Unadvises every sink still listed and releases the connection point, where one is held.
+        /// </summary>
+        public void Finalize() {
+            System.Threading.Monitor.Enter(this);
+            try {
+                if ((this.m_ConnectionPoint != null)) {
+                    foreach (_ISpiderEvents_SinkHelper eventSink in this.m_aEventSinkHelpers) {
+                        this.m_ConnectionPoint.Unadvise(eventSink.m_dwCookie);
+                    }
+                    System.Runtime.InteropServices.Marshal.ReleaseComObject(this.m_ConnectionPoint);
+                    this.m_ConnectionPoint = null;
+                    this.m_aEventSinkHelpers = null;
+                }
+            }
+            finally {
+                System.Threading.Monitor.Exit(this);
+            }
+        }
+    }
 }

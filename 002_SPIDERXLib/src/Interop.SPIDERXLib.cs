@@ -147,6 +147,15 @@ namespace SPIDERXLib
     }
 
     /// <summary>
+    /// Coclass interface of the component: it carries ISpider's GUID, and `new Spider()` creates a
+    /// SpiderClass through CoClass.
+    /// </summary>
+    [ComImport, Guid("0B7CD3A8-D87B-4263-B03A-77524A905AED"), CoClass(typeof(SpiderClass))]
+    public interface Spider : ISpider, _ISpiderEvents_Event
+    {
+    }
+
+    /// <summary>
     /// Creatable coclass for the component. ComSourceInterfaces names _ISpiderEvents as the event
     /// source, and the string uses the double-null terminated list form that attribute requires.
     /// </summary>
@@ -208,6 +217,10 @@ namespace SPIDERXLib
         [DispId(0x33), MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
         [return: MarshalAs(UnmanagedType.BStr)]
         public virtual extern string CanonicalizeUrl([In, MarshalAs(UnmanagedType.BStr)] string url);
+        [method: MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
+        public virtual extern event _ISpiderEvents_PercentDoneEventHandler PercentDone;
+        [method: MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
+        public virtual extern event _ISpiderEvents_AbortCheckEventHandler AbortCheck;
     }
 
     /// <summary>
@@ -225,6 +238,17 @@ namespace SPIDERXLib
         /// </summary>
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(2)]
         void AbortCheck(out int abort);
+    }
+
+    /// <summary>
+    /// Managed face of the event interface. The runtime creates the provider that
+    /// ComEventInterface names and forwards adding and removing handlers to it.
+    /// </summary>
+    [ComVisible(false), ComEventInterface(typeof(_ISpiderEvents), typeof(_ISpiderEvents_EventProvider)), TypeLibType(TypeLibTypeFlags.FHidden)]
+    public interface _ISpiderEvents_Event
+    {
+        event _ISpiderEvents_PercentDoneEventHandler PercentDone;
+        event _ISpiderEvents_AbortCheckEventHandler AbortCheck;
     }
 
     /// <summary>
