@@ -35,6 +35,7 @@ Partial Class frmAbout
         Me.cmdOk.TabIndex = 0
         Me.cmdOk.Text = "Ok"
         Me.cmdOk.UseVisualStyleBackColor = True
+        AddHandler Me.cmdOk.Click, AddressOf Me.CmdOkClick
         '
         'lblSoftware
         '
@@ -84,6 +85,7 @@ Partial Class frmAbout
         Me.lnkSiteUrl.TabIndex = 7
         Me.lnkSiteUrl.TabStop = True
         Me.lnkSiteUrl.Text = "http://www.vendor.example"
+        AddHandler Me.lnkSiteUrl.LinkClicked, AddressOf Me.LnkSiteUrlLinkClicked
         '
         'frmAbout
         '

@@ -10,4 +10,18 @@ Public Class frmAbout
 
     End Sub
 
+    ''' <summary>
+    ''' Closes the About box.
+    ''' </summary>
+    Public Sub CmdOkClick(sender As Object, e As EventArgs)
+        Me.Close()
+    End Sub
+
+    ''' <summary>
+    ''' Opens the link's own text, the site's address, with the system's default handler.
+    ''' </summary>
+    Public Sub LnkSiteUrlLinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs)
+        Process.Start(lnkSiteUrl.Text)
+    End Sub
+
 End Class
