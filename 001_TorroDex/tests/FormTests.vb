@@ -18,6 +18,9 @@ Public Class AppSettingsTests
 
     Private ReadOnly startDirectory As String = Environment.CurrentDirectory
     Private ReadOnly workDirectory As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+    Private Shared ReadOnly TextBoxes As String() = {"txtUserAgent", "txtProxyDomain", "txtPort", "txtUsername", "txtPassword"}
+    Private Shared ReadOnly ProxyFields As String() = {"lblProxyDomain", "lblPort", "txtProxyDomain", "txtPort", "chkRequiresAuth"}
+    Private Shared ReadOnly CredentialFields As String() = {"lblUsername", "lblPassword", "txtUsername", "txtPassword"}
 
     Public Sub New()
         Directory.CreateDirectory(workDirectory)
@@ -46,7 +49,7 @@ Public Class AppSettingsTests
         Return DirectCast(form.Controls.Find(name, True)(0), T)
     End Function
 
-    Private Shared Function Enabled(form As Form, ParamArray names As String()) As Boolean()
+    Private Shared Function Enabled(form As Form, names As String()) As Boolean()
         Return names.Select(Function(name) Find(Of Control)(form, name).Enabled).ToArray()
     End Function
 
@@ -56,11 +59,11 @@ Public Class AppSettingsTests
         Dim settings As frmAppSettings = ShowSettings()
 
         Assert.Equal({"Crawler/2.0", "proxy.example.com", "3128", "alice", "s3cret"},
-            {"txtUserAgent", "txtProxyDomain", "txtPort", "txtUsername", "txtPassword"}.Select(Function(name) Find(Of TextBox)(settings, name).Text))
+            TextBoxes.Select(Function(name) Find(Of TextBox)(settings, name).Text))
         Assert.False(Find(Of CheckBox)(settings, "chkUseProxy").Checked)
         Assert.True(Find(Of CheckBox)(settings, "chkRequiresAuth").Checked)
-        Assert.Equal({False, False, False, False, False}, Enabled(settings, "lblProxyDomain", "lblPort", "txtProxyDomain", "txtPort", "chkRequiresAuth"))
-        Assert.Equal({True, True, True, True}, Enabled(settings, "lblUsername", "lblPassword", "txtUsername", "txtPassword"))
+        Assert.Equal({False, False, False, False, False}, Enabled(settings, ProxyFields))
+        Assert.Equal({True, True, True, True}, Enabled(settings, CredentialFields))
         settings.Close()
     End Sub
 
@@ -70,20 +73,18 @@ Public Class AppSettingsTests
         Dim settings As frmAppSettings = ShowSettings()
         Dim useProxy As CheckBox = Find(Of CheckBox)(settings, "chkUseProxy")
         Dim requiresAuth As CheckBox = Find(Of CheckBox)(settings, "chkRequiresAuth")
-        Dim proxyFields As String() = {"lblProxyDomain", "lblPort", "txtProxyDomain", "txtPort", "chkRequiresAuth"}
-        Dim credentialFields As String() = {"lblUsername", "lblPassword", "txtUsername", "txtPassword"}
 
         useProxy.Checked = True
-        Assert.Equal({True, True, True, True, True}, Enabled(settings, proxyFields))
-        Assert.Equal({False, False, False, False}, Enabled(settings, credentialFields))
+        Assert.Equal({True, True, True, True, True}, Enabled(settings, ProxyFields))
+        Assert.Equal({False, False, False, False}, Enabled(settings, CredentialFields))
         requiresAuth.Checked = True
-        Assert.Equal({True, True, True, True}, Enabled(settings, credentialFields))
+        Assert.Equal({True, True, True, True}, Enabled(settings, CredentialFields))
         useProxy.Checked = False
-        Assert.Equal({False, False, False, False, False}, Enabled(settings, proxyFields))
+        Assert.Equal({False, False, False, False, False}, Enabled(settings, ProxyFields))
         Assert.True(requiresAuth.Checked)
-        Assert.Equal({True, True, True, True}, Enabled(settings, credentialFields))
+        Assert.Equal({True, True, True, True}, Enabled(settings, CredentialFields))
         requiresAuth.Checked = False
-        Assert.Equal({False, False, False, False}, Enabled(settings, credentialFields))
+        Assert.Equal({False, False, False, False}, Enabled(settings, CredentialFields))
         settings.Close()
     End Sub
 
@@ -110,7 +111,7 @@ Public Class AppSettingsTests
 
         Dim reloaded As frmAppSettings = ShowSettings()
         Assert.Equal({"Agent/3", "gateway.example.org", "8888", "bob", "hunter2"},
-            {"txtUserAgent", "txtProxyDomain", "txtPort", "txtUsername", "txtPassword"}.Select(Function(name) Find(Of TextBox)(reloaded, name).Text))
+            TextBoxes.Select(Function(name) Find(Of TextBox)(reloaded, name).Text))
         Assert.True(Find(Of CheckBox)(reloaded, "chkUseProxy").Checked)
         Assert.True(Find(Of CheckBox)(reloaded, "chkRequiresAuth").Checked)
         reloaded.Close()
