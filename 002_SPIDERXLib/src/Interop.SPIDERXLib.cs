@@ -35,11 +35,11 @@ namespace SPIDERXLib
         /// Forwards the progress event. With no handler attached the event is dropped rather than
         /// raising a null delegate call.
         /// </summary>
-        public void PercentDone(int a)
+        public void PercentDone(int pctDone)
         {
             if (this.m_PercentDoneDelegate != null)
             {
-                this.m_PercentDoneDelegate(a);
+                this.m_PercentDoneDelegate(pctDone);
             }
         }
 
@@ -48,14 +48,14 @@ namespace SPIDERXLib
         /// with no handler attached the crawl continues, and an out parameter must be assigned on
         /// every path.
         /// </summary>
-        public void AbortCheck(out int a)
+        public void AbortCheck(out int abort)
         {
-            // Only a handler may overwrite this default. Whatever the delegate leaves in a is
+            // Only a handler may overwrite this default. Whatever the delegate leaves in abort is
             // passed straight back to the component.
-            a = 0;
+            abort = 0;
             if (this.m_AbortCheckDelegate != null)
             {
-                this.m_AbortCheckDelegate(out a);
+                this.m_AbortCheckDelegate(out abort);
             }
         }
     }
