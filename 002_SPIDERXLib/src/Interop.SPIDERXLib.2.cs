@@ -16,12 +16,10 @@ namespace SPIDERXLib {
         private void Init() {
             // Runs under the lock whenever no connection point is held, so after the last handler
             // leaves it also starts a fresh, empty sink list.
-            System.Runtime.InteropServices.ComTypes.IConnectionPoint connectionPoint = null;
-            System.Guid tmpGuid = new System.Guid(new byte[] { 23, 42, 46, 54, 232, 46, 235, 75, 170, 198, 170, 48, 170, 225, 79, 148 });
+            System.Guid eventInterfaceGuid = typeof(_ISpiderEvents).GUID;
             // FindConnectionPoint asks the container for the connection point of the event
             // interface that this GUID names.
-            this.m_ConnectionPointContainer.FindConnectionPoint(ref tmpGuid, out connectionPoint);
-            this.m_ConnectionPoint = ((System.Runtime.InteropServices.ComTypes.IConnectionPoint)(connectionPoint));
+            this.m_ConnectionPointContainer.FindConnectionPoint(ref eventInterfaceGuid, out this.m_ConnectionPoint);
             this.m_aEventSinkHelpers = new System.Collections.ArrayList();
             return;
         }
