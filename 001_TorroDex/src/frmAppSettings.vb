@@ -114,8 +114,7 @@ Partial Public Class frmAppSettings
 		' text.
 		If (encryptedPassword <> string.Empty) Then
 			Dim simpleAES as SimpleAES = New SimpleAES()
-			Dim decryptedPassword as String = simpleAES.DecryptString(encryptedPassword)
-			txtPassword.Text = decryptedPassword
+			txtPassword.Text = simpleAES.DecryptString(encryptedPassword)
 		Else
 			txtPassword.Text = ""
 		End If
@@ -187,8 +186,7 @@ Partial Public Class frmAppSettings
 		' Unlike loading, saving encrypts even an empty password, so the stored text is whatever
 		' EncryptToString returns for an empty string, and the next load passes it to
 		' DecryptString.
-		Dim encryptedPassword as String = simpleAES.EncryptToString(txtPassword.Text)
-		proxyPasswordNode.InnerText = encryptedPassword
+		proxyPasswordNode.InnerText = simpleAES.EncryptToString(txtPassword.Text)
 		' save the changes to the xml
 		xmlDoc.Save("AppSettings.xml")
 		' Close dialog
